@@ -1,0 +1,1 @@
+<%@ Application Language="vb" CodeBehind="Global.asax.vb" Inherits="WebPdv.Global_asax" %>
