@@ -1,11 +1,14 @@
 #!/usr/bin/env bash
-# Builds the site and starts it at http://127.0.0.1:8080/: Xvfb :99 for its message boxes, Mono's
-# FastCGI server on src/ and nginx in front of it. Pids and logs go in .run/.
+# Builds the site and starts it at http://127.0.0.1:8080/: a private MariaDB (its socket only,
+# src/App_Data/WebPdv.sql loaded on its first run), the SQL Server stand-in on 127.0.0.1:1433,
+# Xvfb :99 for the message boxes, Mono's FastCGI server on src/ and nginx in front of it.
+# Data, pids and logs go in .run/.
 set -e
 root=$(cd "$(dirname "$0")" && pwd)
 run=$root/.run
 mkdir -p "$run/nginx"
 dotnet build "$root/src/WebPdv.vbproj" -nologo -v q
+dotnet build "$root/stubs/SqlServer/SqlServer.vbproj" -nologo -v q
 
 # start NAME COMMAND...: runs COMMAND in the background unless NAME already runs.
 start() {
@@ -15,6 +18,22 @@ start() {
     nohup "$@" > "$run/$name.log" 2>&1 &
     echo $! > "$run/$name.pid"
 }
+
+socket=$run/mariadb.sock
+if [ ! -d "$run/mariadb" ]; then
+    mariadb-install-db --no-defaults --datadir="$run/mariadb" --user=root \
+        --auth-root-authentication-method=normal > "$run/mariadb-install.log"
+    nuevo=1
+fi
+start mariadb mariadbd --no-defaults --datadir="$run/mariadb" --socket="$socket" --skip-networking \
+    --user=root --log-error="$run/mariadb.err"
+for i in $(seq 60); do mariadb --socket="$socket" -uroot -e "" 2>/dev/null && break; sleep 1; done
+if [ -n "${nuevo:-}" ]; then
+    mariadb --socket="$socket" -uroot -e "CREATE DATABASE WebPdv"
+    mariadb --socket="$socket" -uroot WebPdv < "$root/src/App_Data/WebPdv.sql"
+fi
+start sqlserver dotnet "$root/stubs/SqlServer/bin/Debug/net10.0/SqlServer.dll" \
+    "Server=$socket;Protocol=Unix;User ID=root;Database=WebPdv"
 
 start xvfb Xvfb :99 -nolisten tcp
 start fastcgi env PATH="$root/stubs:$PATH" DISPLAY=:99 MONO_IOMAP=all \
@@ -47,7 +66,7 @@ CONF
 start nginx nginx -e "$run/nginx.log" -p "$run" -c "$run/nginx.conf"
 
 for i in $(seq 180); do
-    if curl -sf -o /dev/null http://127.0.0.1:8080/; then
+    if (exec 3<>/dev/tcp/127.0.0.1/1433) 2>/dev/null && curl -sf -o /dev/null http://127.0.0.1:8080/; then
         echo "WebPdv: http://127.0.0.1:8080/"
         exit 0
     fi

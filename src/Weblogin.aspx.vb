@@ -7,15 +7,13 @@ Partial Public Class WebLogin
             Dim usuario As DataRow
             usuario = Page.Session("USUARIO")
             If usuario IsNot Nothing Then
-                Response.Redirect("WebLogin.aspx")
+                mostrarMenuLogon(usuario)
             Else
                 mostrarMenuLogout()
             End If
         Else
-            If Me.User IsNot Nothing Then
-                mostrarMenuLogon(Me.User)
-            Else
-                Response.Redirect("WebLogin.aspx")
+            If Page.Session("USUARIO") IsNot Nothing Then
+                mostrarMenuLogon(Page.Session("USUARIO"))
             End If
         End If
     End Sub
@@ -48,6 +46,7 @@ Partial Public Class WebLogin
     End Sub
 
     Public Sub mostrarMenuLogout()
+        imgFoto.Visible = False
 
     End Sub
 
