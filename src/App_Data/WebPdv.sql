@@ -77,11 +77,51 @@ INSERT INTO usuarios (nombre, pass, foto_Usuario) VALUES ('admin', 'admin', 'usu
 INSERT INTO departamentos (descripcion) VALUES ('Abarrotes'), ('Limpieza');
 INSERT INTO unidades (descripcion) VALUES ('Pieza'), ('Kilo');
 
+-- The warehouse grid's rows: a product each, the value of its stock (stock times unit price) ninth.
+CREATE VIEW existencias AS
+SELECT p.cod, p.nombre, p.descripcion, d.descripcion AS departamento, u.descripcion AS unidad,
+       p.punitario, p.precioventa, p.stock, p.stock * p.punitario AS valor
+FROM productos p
+JOIN departamentos d ON d.iddep = p.iddep
+JOIN unidades u ON u.idunidad = p.idunidad;
+
 DELIMITER //
 
 CREATE PROCEDURE obtenerUsuarioLogin(IN user VARCHAR(50), IN pass VARCHAR(50))
 BEGIN
     SELECT * FROM usuarios u WHERE u.nombre = user AND u.pass = pass;
+END //
+
+CREATE PROCEDURE cboUnida()
+BEGIN
+    SELECT idunidad, descripcion FROM unidades ORDER BY idunidad;
+END //
+
+CREATE PROCEDURE cboDep()
+BEGIN
+    SELECT iddep, descripcion FROM departamentos ORDER BY iddep;
+END //
+
+CREATE PROCEDURE VerStock()
+BEGIN
+    SELECT * FROM existencias ORDER BY cod;
+END //
+
+CREATE PROCEDURE BuscaProducto(IN Cod VARCHAR(30))
+BEGIN
+    SELECT * FROM existencias e WHERE e.cod = Cod;
+END //
+
+CREATE PROCEDURE VerStockDep(IN iddep INT)
+BEGIN
+    SELECT e.* FROM existencias e JOIN productos p ON p.cod = e.cod WHERE p.iddep = iddep ORDER BY e.cod;
+END //
+
+CREATE PROCEDURE InsertProductos(IN cod VARCHAR(30), IN nombre VARCHAR(100), IN descripcion VARCHAR(200),
+    IN iddep INT, IN idunidad INT, IN punitario DECIMAL(10,2), IN precioventa DECIMAL(10,2), IN stock INT)
+BEGIN
+    INSERT INTO productos (cod, nombre, descripcion, iddep, idunidad, punitario, precioventa, stock)
+    VALUES (cod, nombre, descripcion, iddep, idunidad, punitario, precioventa, stock);
 END //
 
 DELIMITER ;

@@ -1,7 +1,9 @@
 Imports System.Diagnostics
+Imports System.IO
 Imports System.Net
 Imports System.Net.Http
 Imports System.Text.RegularExpressions
+Imports MySqlConnector
 Imports Xunit
 
 <Assembly: CollectionBehavior(DisableTestParallelization:=True)>
@@ -62,6 +64,27 @@ Public Class Navegador
         Url = peticion.Result.RequestMessage.RequestUri
         Html = WebUtility.HtmlDecode(peticion.Result.Content.ReadAsStringAsync().Result)
         Return Html
+    End Function
+
+    ''' <summary>The checkout's folder, where start.sh is.</summary>
+    Public Shared Function Raiz() As String
+        Dim carpeta = AppContext.BaseDirectory
+        Do Until File.Exists(Path.Combine(carpeta, "start.sh"))
+            carpeta = Path.GetDirectoryName(carpeta.TrimEnd("/"c))
+        Loop
+        Return carpeta
+    End Function
+
+    ''' <summary>The first value that the query, with its values as @p0, @p1..., gives on the site's MariaDB.</summary>
+    Public Shared Function Consultar(sql As String, ParamArray valores() As Object) As Object
+        Using cn As New MySqlConnection("Server=" & Path.Combine(Raiz(), ".run", "mariadb.sock") & ";Protocol=Unix;User ID=root;Database=WebPdv")
+            cn.Open()
+            Dim cmd As New MySqlCommand(sql, cn)
+            For i = 0 To valores.Length - 1
+                cmd.Parameters.AddWithValue("@p" & i, valores(i))
+            Next
+            Return cmd.ExecuteScalar()
+        End Using
     End Function
 
     Private Shared Function Atributo(etiqueta As String, nombre As String) As String
