@@ -124,4 +124,11 @@ BEGIN
     VALUES (cod, nombre, descripcion, iddep, idunidad, punitario, precioventa, stock);
 END //
 
+CREATE PROCEDURE InserCP(IN nombre VARCHAR(100), IN dir VARCHAR(200), IN ciudad VARCHAR(100),
+    IN municipio VARCHAR(100), IN cp VARCHAR(10), IN rfc VARCHAR(20), IN foto VARCHAR(150))
+BEGIN
+    INSERT INTO clientes (nombre, dir, ciudad, municipio, cp, rfc, foto)
+    VALUES (nombre, dir, ciudad, municipio, cp, rfc, foto);
+END //
+
 DELIMITER ;
