@@ -131,4 +131,55 @@ BEGIN
     VALUES (nombre, dir, ciudad, municipio, cp, rfc, foto);
 END //
 
+CREATE PROCEDURE CountTiket()
+BEGIN
+    SELECT COALESCE(MAX(idventa), 0) + 1 AS idventa FROM ventas;
+END //
+
+CREATE PROCEDURE VerCarro()
+BEGIN
+    SELECT c.codigo, p.nombre, p.descripcion, c.cantidad, c.pventa, c.total
+    FROM carro c JOIN productos p ON p.idproducto = c.idproducto ORDER BY c.idcarro;
+END //
+
+CREATE PROCEDURE BProduc(IN Cod VARCHAR(30))
+BEGIN
+    SELECT p.cod, p.nombre, p.descripcion, p.punitario, p.precioventa, p.stock, p.idproducto
+    FROM productos p WHERE p.cod = Cod;
+END //
+
+CREATE PROCEDURE Icarro(IN idventa INT, IN idproducto INT, IN iduser INT, IN idcliente INT,
+    IN punitario DECIMAL(10,2), IN pventa DECIMAL(10,2), IN cantidad INT, IN subtotal DECIMAL(12,2),
+    IN iva DECIMAL(12,2), IN descuento DECIMAL(12,2), IN total DECIMAL(12,2), IN codigo VARCHAR(30))
+BEGIN
+    INSERT INTO carro (idventa, idproducto, iduser, idcliente, punitario, pventa, cantidad, subtotal, iva, descuento, total, codigo)
+    VALUES (idventa, idproducto, iduser, idcliente, punitario, pventa, cantidad, subtotal, iva, descuento, total, codigo);
+END //
+
+CREATE PROCEDURE TranStockVenta(IN idproducto INT, IN cantidad INT, OUT stock INT)
+BEGIN
+    UPDATE productos p SET p.stock = p.stock - cantidad WHERE p.idproducto = idproducto AND p.stock >= cantidad;
+    IF ROW_COUNT() = 0 THEN
+        SIGNAL SQLSTATE '45000' SET MESSAGE_TEXT = 'Stock Agotado';
+    END IF;
+    SELECT p.stock INTO stock FROM productos p WHERE p.idproducto = idproducto;
+END //
+
+-- The sale takes the number that CountTiket gave the cart's lines.
+CREATE PROCEDURE InsertVentas(IN iduser INT, IN fecha DATETIME, IN total DECIMAL(12,2), IN tipopago CHAR(1), IN facturado INT)
+BEGIN
+    INSERT INTO ventas (idventa, iduser, fecha, total, tipopago, facturado)
+    SELECT COALESCE(MAX(v.idventa), 0) + 1, iduser, fecha, total, tipopago, facturado FROM ventas v;
+END //
+
+CREATE PROCEDURE InsertVentaDetalle()
+BEGIN
+    INSERT INTO ventadetalle SELECT * FROM carro;
+END //
+
+CREATE PROCEDURE DeleteCarro()
+BEGIN
+    DELETE FROM carro;
+END //
+
 DELIMITER ;
