@@ -4,7 +4,7 @@
     <p>Ticket: <asp:Label ID="lblIdVenta" runat="server" /> Fecha: <asp:Label ID="lblFecha" runat="server" />
         Usuario: <asp:Label ID="lblIdUser" runat="server" Text="1" /> Cliente: <asp:Label ID="lblIdCliente" runat="server" Text="0" /></p>
     <p>Código: <asp:TextBox ID="txtCod" runat="server" /> Cantidad: <asp:TextBox ID="txtCantidad" runat="server" Text="1" />
-        <asp:ImageButton ID="cmdAdd" runat="server" ImageUrl="~/Imagenes/blanco.png" AlternateText="Agregar" /></p>
+        <asp:ImageButton ID="cmdAdd" runat="server" ImageUrl="~/Imagenes/boton.png" AlternateText="Agregar" /></p>
     <p>Producto: <asp:Label ID="lblIdProducto" runat="server" /> <asp:Label ID="lblNombre" runat="server" />
         <asp:Label ID="lblDescripcion" runat="server" /> <asp:Label ID="lblDep" runat="server" />
         Precio unitario: <asp:Label ID="lblPUnitario" runat="server" /> Precio de venta: <asp:Label ID="lblPVenta" runat="server" />
@@ -17,5 +17,5 @@
         <asp:Label ID="Label9" runat="server" Text="Descuento:" /> <asp:Label ID="lblDescuento" runat="server" Text="0" />
         Total: <asp:Label ID="lblTotal" runat="server" /></p>
     <p>Efectivo: <asp:TextBox ID="txtEfectivo" runat="server" /> Cambio: <asp:Label ID="lblCambio" runat="server" /></p>
-    <asp:ImageButton ID="cmdGuardar" runat="server" ImageUrl="~/Imagenes/blanco.png" AlternateText="Guardar venta" />
+    <asp:ImageButton ID="cmdGuardar" runat="server" ImageUrl="~/Imagenes/boton.png" AlternateText="Guardar venta" />
 </asp:Content>
