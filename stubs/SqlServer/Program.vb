@@ -128,19 +128,13 @@ Module Program
     Private Function LeerValor(r As BinaryReader) As Object
         Dim tipo = r.ReadByte()
         Select Case tipo
-            Case &H26, &H6D, &H6F, &H68
+            Case &H26, &H6D, &H6F
                 r.ReadByte()
                 Dim b = r.ReadBytes(r.ReadByte())
                 If b.Length = 0 Then Return DBNull.Value
-                If tipo = &H6D Then Return If(b.Length = 8, BitConverter.ToDouble(b), BitConverter.ToSingle(b))
-                If tipo = &H68 Then Return b(0) <> 0
+                If tipo = &H6D Then Return BitConverter.ToDouble(b)
                 If tipo = &H6F Then Return New Date(1900, 1, 1).AddDays(BitConverter.ToInt32(b)).AddMilliseconds(BitConverter.ToUInt32(b, 4) * 10 / 3)
-                Select Case b.Length
-                    Case 1 : Return b(0)
-                    Case 2 : Return BitConverter.ToInt16(b)
-                    Case 4 : Return BitConverter.ToInt32(b)
-                    Case Else : Return BitConverter.ToInt64(b)
-                End Select
+                Return If(b.Length = 4, BitConverter.ToInt32(b), BitConverter.ToInt64(b))
             Case &H6A, &H6C
                 r.ReadBytes(2)
                 Dim escala = r.ReadByte()
@@ -150,11 +144,11 @@ Module Program
                 Dim b(15) As Byte
                 r.ReadBytes(largo - 1).CopyTo(b, 0)
                 Return New Decimal(BitConverter.ToInt32(b, 0), BitConverter.ToInt32(b, 4), BitConverter.ToInt32(b, 8), Not positivo, escala)
-            Case &HA7, &HE7, &HAF, &HEF
+            Case &HA7, &HE7
                 r.ReadBytes(7)
                 Dim largo = r.ReadUInt16()
                 If largo = &HFFFF Then Return DBNull.Value
-                Return If(tipo = &HA7 OrElse tipo = &HAF, Encoding.Latin1, Encoding.Unicode).GetString(r.ReadBytes(largo))
+                Return If(tipo = &HA7, Encoding.Latin1, Encoding.Unicode).GetString(r.ReadBytes(largo))
             Case Else
                 Throw New NotSupportedException("Tipo de parámetro TDS " & tipo)
         End Select
