@@ -54,7 +54,7 @@ Public Class CatAlmacenTests
 
     <Fact>
     Public Sub LaPrimeraVisitaListaLosProductosConElTotal()
-        Productos.Value.ToString()
+        Assert.NotNull(Productos.Value)
         Dim navegador As New Navegador
         Dim html = navegador.Abrir("CatAlmacen.aspx")
         Dim total = Decimal.Parse(Regex.Match(html, "id=""ctl00_MainContent_lblTotal"">([^<]*)<").Groups(1).Value, CultureInfo.InvariantCulture)
@@ -68,7 +68,7 @@ Public Class CatAlmacenTests
     <InlineData("A", True)>
     <InlineData("B", False)>
     Public Sub BuscarPorCodigoMuestraSoloEseProducto(producto As String, resaltada As Boolean)
-        Productos.Value.ToString()
+        Assert.NotNull(Productos.Value)
         Dim navegador As New Navegador
         navegador.Abrir("CatAlmacen.aspx")
         navegador.Enviar(New Dictionary(Of String, String) From {
@@ -80,7 +80,7 @@ Public Class CatAlmacenTests
 
     <Fact>
     Public Sub ElegirUnDepartamentoMuestraSoloSusProductos()
-        Productos.Value.ToString()
+        Assert.NotNull(Productos.Value)
         Dim navegador As New Navegador
         navegador.Abrir("CatAlmacen.aspx")
         navegador.Enviar(New Dictionary(Of String, String) From {
