@@ -3,17 +3,17 @@ Partial Public Class WebLogin
     Inherits System.Web.UI.Page
 
     Protected Sub Page_Load(ByVal sender As Object, ByVal e As System.EventArgs) Handles Me.Load
+        Dim usuario As DataRow
+        usuario = Page.Session("USUARIO")
         If Not IsPostBack Then
-            Dim usuario As DataRow
-            usuario = Page.Session("USUARIO")
             If usuario IsNot Nothing Then
                 mostrarMenuLogon(usuario)
             Else
                 mostrarMenuLogout()
             End If
         Else
-            If Page.Session("USUARIO") IsNot Nothing Then
-                mostrarMenuLogon(Page.Session("USUARIO"))
+            If usuario IsNot Nothing Then
+                mostrarMenuLogon(usuario)
             End If
         End If
     End Sub
