@@ -30,15 +30,14 @@ Partial Public Class WebClient
         array_valores(3) = TextBox4.Text
         array_valores(4) = TextBox5.Text
         array_valores(5) = TextBox6.Text
-        ' Without an upload, slot 6 stays Nothing.
+        ' Without an upload, or with one that cargarImagen refuses, slot 6 stays Nothing.
         If fuFoto.HasFile Then
             Dim extension As String
             extension = System.IO.Path.GetExtension(fuFoto.FileName).ToLower
             ' The stored name drops the folder; only the upload path adds "Fotos/". Example:
             ' "Norte/Sur" and "Foto.JPG" give "Norte_Sur.jpg".
             Dim nombreArchivo As String = NombreDeArchivo(txtNombre.Text) + extension
-            array_valores(6) = nombreArchivo
-            CType(Master, Site).cargarImagen(fuFoto, "Fotos/" + nombreArchivo)
+            If CType(Master, Site).cargarImagen(fuFoto, "Fotos/" + nombreArchivo) Then array_valores(6) = nombreArchivo
         End If
 
         obj_con.execStoreProcedure("InserCP", array_campos, array_valores, "", False)

@@ -41,5 +41,6 @@ Public Class ClientesTests
         Dim navegador = Registrar("Foto.txt")
         Assert.Equal(2, navegador.Cajas)
         Assert.False(File.Exists(Path.Combine(Fotos, nombre & ".txt")))
+        Assert.Equal(DBNull.Value, Navegador.Consultar("SELECT foto FROM clientes WHERE nombre = @p0", nombre))
     End Sub
 End Class
