@@ -32,7 +32,7 @@ Public Class Site
         Dim Extencionvalida As Boolean
         Dim ExtencionesValidas() As String
         Dim Tamaño As Integer
-        RutaQueraGuardar = Me.Server.HtmlEncode(Request.PhysicalApplicationPath)
+        RutaQueraGuardar = Request.PhysicalApplicationPath
         Extencionvalida = False
         Tamaño = fuFoto.PostedFile.ContentLength
 
