@@ -52,19 +52,20 @@ Public Class CatAlmacen
     Sub ConsultaCod(ByVal var As String)
         Try
             Dim objCon As New conexion
-            Dim cn As SqlConnection = objCon.ObtenerConexion
-            cn.Open()
-            Dim cmd As New SqlCommand
-            cmd.Connection = cn
-            cmd.CommandType = CommandType.StoredProcedure
-            cmd.CommandText = "BuscaProducto"
-            cmd.Parameters.Add(New SqlParameter("@Cod", SqlDbType.VarChar)).Value = var.ToString
-            Dim da As New SqlDataAdapter
-            Dim dsLista As New DataSet
-            da.SelectCommand = cmd
-            da.Fill(dsLista)
-            dgProductos.DataSource = dsLista
-            dgProductos.DataBind()
+            Using cn As SqlConnection = objCon.ObtenerConexion
+                cn.Open()
+                Dim cmd As New SqlCommand
+                cmd.Connection = cn
+                cmd.CommandType = CommandType.StoredProcedure
+                cmd.CommandText = "BuscaProducto"
+                cmd.Parameters.Add(New SqlParameter("@Cod", SqlDbType.VarChar)).Value = var.ToString
+                Dim da As New SqlDataAdapter
+                Dim dsLista As New DataSet
+                da.SelectCommand = cmd
+                da.Fill(dsLista)
+                dgProductos.DataSource = dsLista
+                dgProductos.DataBind()
+            End Using
         Catch ex As Exception
             MsgBox("no exiten datos" & ex.ToString)
         End Try
@@ -74,20 +75,21 @@ Public Class CatAlmacen
     Sub ConsultaDep()
         Try
             Dim objCon As New conexion
-            Dim cn As SqlConnection = objCon.ObtenerConexion
-            cn.Open()
-            Dim cmd As New SqlCommand
-            cmd.Connection = cn
-            cmd.CommandType = CommandType.StoredProcedure
-            cmd.CommandText = "VerStockDep"
-            ' An empty or non-numeric selection is sent as department 0.
-            cmd.Parameters.Add(New SqlParameter("@iddep", SqlDbType.Int)).Value = Val(cboDep2.SelectedValue)
-            Dim da As New SqlDataAdapter
-            Dim dsLista As New DataSet
-            da.SelectCommand = cmd
-            da.Fill(dsLista)
-            dgProductos.DataSource = dsLista
-            dgProductos.DataBind()
+            Using cn As SqlConnection = objCon.ObtenerConexion
+                cn.Open()
+                Dim cmd As New SqlCommand
+                cmd.Connection = cn
+                cmd.CommandType = CommandType.StoredProcedure
+                cmd.CommandText = "VerStockDep"
+                ' An empty or non-numeric selection is sent as department 0.
+                cmd.Parameters.Add(New SqlParameter("@iddep", SqlDbType.Int)).Value = Val(cboDep2.SelectedValue)
+                Dim da As New SqlDataAdapter
+                Dim dsLista As New DataSet
+                da.SelectCommand = cmd
+                da.Fill(dsLista)
+                dgProductos.DataSource = dsLista
+                dgProductos.DataBind()
+            End Using
             ' Rows counts only the grid rows rendered on the current page.
             txtStock.Text = dgProductos.Rows.Count
 
@@ -105,22 +107,23 @@ Public Class CatAlmacen
 
         Try
             Dim objCon As New conexion
-            Dim cn As SqlConnection = objCon.ObtenerConexion
-            cn.Open()
-            Dim cmd As New SqlCommand
-            cmd.Connection = cn
-            cmd.CommandType = CommandType.StoredProcedure
-            cmd.CommandText = "InsertProductos"
-            cmd.Parameters.AddWithValue("@cod", txtCodigo.Text.ToString)
-            cmd.Parameters.AddWithValue("@nombre", txtNombre.Text.ToString)
-            cmd.Parameters.AddWithValue("@descripcion", txtDescripcion.Text.ToString)
-            cmd.Parameters.AddWithValue("@iddep", CInt(cboDep.SelectedValue))
-            cmd.Parameters.AddWithValue("@idunidad", CInt(cboUnidad.SelectedValue))
-            cmd.Parameters.AddWithValue("@punitario", CDec(txtPunitario.Text))
-            cmd.Parameters.AddWithValue("@precioventa", CDec(txtPVenta.Text))
-            cmd.Parameters.AddWithValue("@stock", CInt(txtStock.Text))
-            MsgBox("codigo" & txtCodigo.Text.ToString() & "nombre" & txtNombre.Text.ToString & "descrip" & txtDescripcion.Text.ToString() & "dep" & CInt(cboDep.SelectedValue) & "Unidad" & CInt(cboUnidad.SelectedValue) & "Punitario" & CDec(txtPunitario.Text) & "Pventa" & CDec(txtPVenta.Text) & "Stock" & CInt(txtStock.Text))
-            cmd.ExecuteNonQuery()
+            Using cn As SqlConnection = objCon.ObtenerConexion
+                cn.Open()
+                Dim cmd As New SqlCommand
+                cmd.Connection = cn
+                cmd.CommandType = CommandType.StoredProcedure
+                cmd.CommandText = "InsertProductos"
+                cmd.Parameters.AddWithValue("@cod", txtCodigo.Text.ToString)
+                cmd.Parameters.AddWithValue("@nombre", txtNombre.Text.ToString)
+                cmd.Parameters.AddWithValue("@descripcion", txtDescripcion.Text.ToString)
+                cmd.Parameters.AddWithValue("@iddep", CInt(cboDep.SelectedValue))
+                cmd.Parameters.AddWithValue("@idunidad", CInt(cboUnidad.SelectedValue))
+                cmd.Parameters.AddWithValue("@punitario", CDec(txtPunitario.Text))
+                cmd.Parameters.AddWithValue("@precioventa", CDec(txtPVenta.Text))
+                cmd.Parameters.AddWithValue("@stock", CInt(txtStock.Text))
+                MsgBox("codigo" & txtCodigo.Text.ToString() & "nombre" & txtNombre.Text.ToString & "descrip" & txtDescripcion.Text.ToString() & "dep" & CInt(cboDep.SelectedValue) & "Unidad" & CInt(cboUnidad.SelectedValue) & "Punitario" & CDec(txtPunitario.Text) & "Pventa" & CDec(txtPVenta.Text) & "Stock" & CInt(txtStock.Text))
+                cmd.ExecuteNonQuery()
+            End Using
             ConsultaCod(txtCodigo.Text.ToString())
             MsgBox("Producto Adicionado al Almacen!", MsgBoxStyle.Information)
         Catch ex As Exception
