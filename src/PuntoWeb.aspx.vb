@@ -24,25 +24,28 @@ Public Class PuntoWeb
             Dim Conexion As SqlConnection
             Conn = New conexion
             Conexion = Conn.ObtenerConexion()
-            Conexion.Open()
-            Dim cmd As New SqlCommand
-            cmd.Connection = Conexion
-            cmd.CommandType = CommandType.StoredProcedure
-            cmd.CommandText = "BProduc"
-            cmd.Parameters.Add(New SqlParameter("@Cod", SqlDbType.VarChar)).Value = var.ToString
-            Dim da As New SqlDataAdapter()
-            Dim ds As New DataSet
-            da.SelectCommand = cmd
-            da.Fill(ds)
-            lblNombre.Text = ds.Tables(0).Rows(0).Item(1)
-            lblDescripcion.Text = ds.Tables(0).Rows(0).Item(2)
-            lblPUnitario.Text = Format(ds.Tables(0).Rows(0).Item(3), "C")
-            lblPVenta.Text = Format(ds.Tables(0).Rows(0).Item(4), "C")
-            lblStock.Text = ds.Tables(0).Rows(0).Item(5)
-            lblIdProducto.Text = ds.Tables(0).Rows(0).Item(6)
+            Using Conexion
+                Conexion.Open()
+                Dim cmd As New SqlCommand
+                cmd.Connection = Conexion
+                cmd.CommandType = CommandType.StoredProcedure
+                cmd.CommandText = "BProduc"
+                cmd.Parameters.Add(New SqlParameter("@Cod", SqlDbType.VarChar)).Value = var.ToString
+                Dim da As New SqlDataAdapter()
+                Dim ds As New DataSet
+                da.SelectCommand = cmd
+                da.Fill(ds)
+                lblNombre.Text = ds.Tables(0).Rows(0).Item(1)
+                lblDescripcion.Text = ds.Tables(0).Rows(0).Item(2)
+                lblPUnitario.Text = Format(ds.Tables(0).Rows(0).Item(3), "C")
+                lblPVenta.Text = Format(ds.Tables(0).Rows(0).Item(4), "C")
+                lblStock.Text = ds.Tables(0).Rows(0).Item(5)
+                lblIdProducto.Text = ds.Tables(0).Rows(0).Item(6)
+            End Using
 
         Catch ex As Exception
             MsgBox("no exiten datos" & ex.ToString)
+            Throw
         End Try
     End Sub
     Sub InsertVentas()
@@ -51,20 +54,23 @@ Public Class PuntoWeb
             Dim Con As SqlConnection
             Connex = New conexion
             Con = Connex.ObtenerConexion()
-            Dim cmd As New SqlCommand
-            cmd.Connection = Con
-            cmd.Connection.Open()
-            cmd.CommandType = CommandType.StoredProcedure
-            cmd.CommandText = "InsertVentas"
-            cmd.Parameters.AddWithValue("@iduser", Val(lblIdUser.Text))
-            cmd.Parameters.AddWithValue("@fecha", CDate(lblFecha.Text))
-            cmd.Parameters.AddWithValue("@total", CDec(lblTotal.Text))
-            cmd.Parameters.AddWithValue("@tipopago", "E")
-            cmd.Parameters.AddWithValue("@facturado", 0)
-            cmd.ExecuteNonQuery()
+            Using Con
+                Dim cmd As New SqlCommand
+                cmd.Connection = Con
+                cmd.Connection.Open()
+                cmd.CommandType = CommandType.StoredProcedure
+                cmd.CommandText = "InsertVentas"
+                cmd.Parameters.AddWithValue("@iduser", Val(lblIdUser.Text))
+                cmd.Parameters.AddWithValue("@fecha", CDate(lblFecha.Text))
+                cmd.Parameters.AddWithValue("@total", CDec(lblTotal.Text))
+                cmd.Parameters.AddWithValue("@tipopago", "E")
+                cmd.Parameters.AddWithValue("@facturado", 0)
+                cmd.ExecuteNonQuery()
+            End Using
         Catch ex As Exception
             MsgBox("Error el total=0 no se guarda! ok", MsgBoxStyle.Information)
             MsgBox(ex.ToString)
+            Throw
         End Try
     End Sub
     Sub InsertVentasDetalles()
@@ -73,12 +79,14 @@ Public Class PuntoWeb
             Dim Con As SqlConnection
             Conx = New conexion
             Con = Conx.ObtenerConexion()
-            Dim cmd As New SqlCommand
-            cmd.Connection = Con
-            cmd.Connection.Open()
-            cmd.CommandType = CommandType.StoredProcedure
-            cmd.CommandText = "InsertVentaDetalle"
-            cmd.ExecuteNonQuery()
+            Using Con
+                Dim cmd As New SqlCommand
+                cmd.Connection = Con
+                cmd.Connection.Open()
+                cmd.CommandType = CommandType.StoredProcedure
+                cmd.CommandText = "InsertVentaDetalle"
+                cmd.ExecuteNonQuery()
+            End Using
         Catch ex As Exception
             MsgBox(ex.ToString, MsgBoxStyle.Critical)
             MsgBox("error en la tabla venta detalle")
@@ -90,26 +98,27 @@ Public Class PuntoWeb
             Dim Con As SqlConnection
             Conx = New conexion
             Con = Conx.ObtenerConexion()
-            Con.Open()
-            Dim cmd As New SqlCommand
-            cmd.Connection = Con
-            cmd.CommandType = CommandType.StoredProcedure
-            cmd.CommandText = "InsertProductos"
-            cmd.CommandText = "Icarro"
-            cmd.Parameters.AddWithValue("@idventa", CInt(lblIdVenta.Text))
-            cmd.Parameters.AddWithValue("@idproducto", CInt(lblIdProducto.Text))
-            cmd.Parameters.AddWithValue("@iduser", CInt(lblIdUser.Text))
-            cmd.Parameters.AddWithValue("@idcliente", CInt(lblIdCliente.Text))
-            cmd.Parameters.AddWithValue("@punitario", CDec(lblPUnitario.Text))
-            cmd.Parameters.AddWithValue("@pventa", CDec(lblPVenta.Text))
-            cmd.Parameters.AddWithValue("@cantidad", CInt(txtCantidad.Text))
-            cmd.Parameters.AddWithValue("@subtotal", CDec(lblSub.Text))
-            cmd.Parameters.AddWithValue("@iva", CDec(lblIva.Text))
-            cmd.Parameters.AddWithValue("@descuento", CDec(lblDescuento.Text))
-            cmd.Parameters.AddWithValue("@total", CDec(lblPagar.Text))
-            cmd.Parameters.AddWithValue("@codigo", txtCod.Text)
-            cmd.ExecuteNonQuery()
-            TranckStockVenta()
+            Using Con
+                Con.Open()
+                Dim cmd As New SqlCommand
+                cmd.Connection = Con
+                cmd.CommandType = CommandType.StoredProcedure
+                cmd.CommandText = "InsertProductos"
+                cmd.CommandText = "Icarro"
+                cmd.Parameters.AddWithValue("@idventa", CInt(lblIdVenta.Text))
+                cmd.Parameters.AddWithValue("@idproducto", CInt(lblIdProducto.Text))
+                cmd.Parameters.AddWithValue("@iduser", CInt(lblIdUser.Text))
+                cmd.Parameters.AddWithValue("@idcliente", CInt(lblIdCliente.Text))
+                cmd.Parameters.AddWithValue("@punitario", CDec(lblPUnitario.Text))
+                cmd.Parameters.AddWithValue("@pventa", CDec(lblPVenta.Text))
+                cmd.Parameters.AddWithValue("@cantidad", CInt(txtCantidad.Text))
+                cmd.Parameters.AddWithValue("@subtotal", CDec(lblSub.Text))
+                cmd.Parameters.AddWithValue("@iva", CDec(lblIva.Text))
+                cmd.Parameters.AddWithValue("@descuento", CDec(lblDescuento.Text))
+                cmd.Parameters.AddWithValue("@total", CDec(lblPagar.Text))
+                cmd.Parameters.AddWithValue("@codigo", txtCod.Text)
+                cmd.ExecuteNonQuery()
+            End Using
             VerCarro()
         Catch ex As Exception
             MsgBox(ex.ToString)
@@ -143,6 +152,7 @@ Public Class PuntoWeb
             dgDatos.DataBind()
             Dim i As Integer
             Dim Suma As Decimal = 0
+            lblTotal.Text = ""
             For i = 0 To ds.Tables(0).Rows.Count - 1
                 Suma = Suma + Val(ds.Tables(0).Rows(i).Item(5))
                 lblTotal.Text = Format(Suma, "C")
@@ -196,6 +206,7 @@ Public Class PuntoWeb
             End Using
         Catch ex As Exception
             MsgBox("Stock Agotado", MsgBoxStyle.Information)
+            Throw
         End Try
     End Sub
 
@@ -203,6 +214,7 @@ Public Class PuntoWeb
         Try
             ConsultaCod(txtCod.Text)
             PricexCantida()
+            TranckStockVenta()
             InserCarro()
         Catch ex As Exception
 

@@ -24,6 +24,10 @@ Public Class PuntoWebTests
             {"ctl00$MainContent$cmdAdd.x", "5"}, {"ctl00$MainContent$cmdAdd.y", "5"}})
     End Sub
 
+    Private Shared Sub Guardar(pagina As Navegador)
+        pagina.Enviar(New Dictionary(Of String, String) From {{"ctl00$MainContent$cmdGuardar.x", "5"}, {"ctl00$MainContent$cmdGuardar.y", "5"}})
+    End Sub
+
     Private Function Etiqueta(nombre As String) As String
         Return Regex.Match(navegador.Html, "id=""ctl00_MainContent_" & nombre & """>([^<]*)<").Groups(1).Value
     End Function
@@ -60,18 +64,42 @@ Public Class PuntoWebTests
         Agregar("D", antes + 1)
         Assert.Equal(1, navegador.Cajas)
         Assert.Equal(antes, Stock("D"))
+        Assert.Empty(LineasDelCarro())
     End Sub
 
     <Fact>
     Public Sub GuardarRegistraLaVentaVaciaElCarroYPasaAlSiguienteTicket()
         Dim ticket = CInt(Etiqueta("lblIdVenta"))
         Agregar("U", 1)
-        navegador.Enviar(New Dictionary(Of String, String) From {{"ctl00$MainContent$cmdGuardar.x", "5"}, {"ctl00$MainContent$cmdGuardar.y", "5"}})
+        Guardar(navegador)
         Assert.Equal(0, navegador.Cajas)
         Assert.Equal(20D, CDec(Navegador.Consultar("SELECT total FROM ventas WHERE idventa = @p0 AND iduser = 1 AND DATE(fecha) = CURDATE()", ticket)))
         Assert.Equal(1L, Navegador.Consultar("SELECT COUNT(*) FROM ventadetalle WHERE idventa = @p0 AND codigo = @p1 AND total = 20", ticket, Prefijo & "U"))
         Assert.Equal(0L, Navegador.Consultar("SELECT COUNT(*) FROM carro"))
         Assert.Empty(LineasDelCarro())
+        Assert.Equal("", Etiqueta("lblTotal"))
         Assert.Equal((ticket + 1).ToString(), Etiqueta("lblIdVenta"))
+    End Sub
+
+    <Fact>
+    Public Sub UnCodigoQueNoExisteNoAgregaNada()
+        Agregar("U", 1)
+        Dim antes = Stock("U")
+        Agregar("X", 1)
+        Assert.Equal(1, navegador.Cajas)
+        Assert.Equal({Prefijo & "U"}, LineasDelCarro())
+        Assert.Equal(antes, Stock("U"))
+    End Sub
+
+    <Fact>
+    Public Sub SiLaVentaNoSeGuardaElCarroSeQueda()
+        ' This page opened on an empty cart and shows no total, so InsertVentas fails on it.
+        Dim vieja As New Navegador
+        vieja.Abrir("PuntoWeb.aspx")
+        Agregar("U", 1)
+        Guardar(vieja)
+        Assert.Equal(2, vieja.Cajas)
+        Assert.Equal(1L, Navegador.Consultar("SELECT COUNT(*) FROM carro"))
+        Assert.Equal(0L, Navegador.Consultar("SELECT COUNT(*) FROM ventadetalle WHERE idventa = @p0", CInt(Etiqueta("lblIdVenta"))))
     End Sub
 End Class
