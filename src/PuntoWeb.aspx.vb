@@ -161,7 +161,7 @@ Public Class PuntoWeb
 
         End Try
     End Sub
-    Sub DelteCarro()
+    Sub DeleteCarro()
         Try
             Dim Conx As conexion
             Dim Con As SqlConnection
@@ -180,7 +180,7 @@ Public Class PuntoWeb
             MsgBox(ex.ToString)
         End Try
     End Sub
-    Sub TranckStockVenta()
+    Sub TranStockVenta()
         Try
             Dim Conx As conexion
             Dim Con As SqlConnection
@@ -192,17 +192,17 @@ Public Class PuntoWeb
             cmd.CommandText = "TranStockVenta"
             Dim parId As New SqlParameter("@idproducto", SqlDbType.Int)
             parId.Value = CInt(lblIdProducto.Text)
-            Dim parUser As New SqlParameter("@cantidad", SqlDbType.Int)
-            parUser.Value = CInt(txtCantidad.Text)
-            Dim paRef As New SqlParameter("@stock", SqlDbType.Int)
-            paRef.Direction = ParameterDirection.Output
+            Dim parCantidad As New SqlParameter("@cantidad", SqlDbType.Int)
+            parCantidad.Value = CInt(txtCantidad.Text)
+            Dim parStock As New SqlParameter("@stock", SqlDbType.Int)
+            parStock.Direction = ParameterDirection.Output
             cmd.Parameters.Add(parId)
-            cmd.Parameters.Add(parUser)
-            cmd.Parameters.Add(paRef)
+            cmd.Parameters.Add(parCantidad)
+            cmd.Parameters.Add(parStock)
             Con.Open()
             Using Con
                 cmd.ExecuteNonQuery()
-                lblStock.Text = Val(paRef.Value)
+                lblStock.Text = Val(parStock.Value)
             End Using
         Catch ex As Exception
             MsgBox("Stock Agotado", MsgBoxStyle.Information)
@@ -214,7 +214,7 @@ Public Class PuntoWeb
         Try
             ConsultaCod(txtCod.Text)
             PricexCantida()
-            TranckStockVenta()
+            TranStockVenta()
             InserCarro()
         Catch ex As Exception
 
@@ -230,7 +230,7 @@ Public Class PuntoWeb
         Try
             InsertVentas()
             InsertVentasDetalles()
-            DelteCarro()
+            DeleteCarro()
             CountTiket()
         Catch ex As Exception
 
