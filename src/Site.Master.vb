@@ -9,11 +9,9 @@ Public Class Site
 
     Public Sub llenarCombo(ByRef ddl As DropDownList, storeProcedure As String, value As String, text As String)
         Dim objCon As conexion
-        Dim conq As SqlClient.SqlConnection
 
         Try
             objCon = New conexion
-            conq = objCon.ObtenerConexion
             ' value and text must name columns in the procedure's result.
             ddl.DataValueField = value
             ddl.DataTextField = text

@@ -1,4 +1,3 @@
-Imports System.Data.SqlClient
 Partial Public Class WebLogin
     Inherits System.Web.UI.Page
 
@@ -20,7 +19,6 @@ Partial Public Class WebLogin
 
     Protected Sub Button1_Click(ByVal sender As Object, ByVal e As System.EventArgs) Handles Button1.Click
         Dim obj_con As New conexion
-        Dim conn As SqlConnection = obj_con.ObtenerConexion()
         ' Bound 1 gives two slots; names and values pair by index.
         Dim array_campos(1) As String
         Dim array_valores(1) As Object
@@ -51,9 +49,6 @@ Partial Public Class WebLogin
     End Sub
 
     Public Sub mostrarMenuLogon(ByRef user As DataRow)
-        Dim obj_con As New conexion
-        Dim conn As SqlConnection = obj_con.ObtenerConexion()
-
         ' The photo URL is the fixed folder plus the row's foto_Usuario value.
         imgFoto.ImageUrl = "Imagenes/Fotos/" & user.Item("foto_Usuario")
         imgFoto.Visible = True

@@ -1,4 +1,3 @@
-Imports System.Data.SqlClient
 Partial Public Class WebClient
     Inherits System.Web.UI.Page
 
@@ -10,7 +9,6 @@ Partial Public Class WebClient
 
     Protected Sub Button1_Click(ByVal sender As Object, ByVal e As System.EventArgs) Handles Button1.Click
         Dim obj_con As New conexion
-        Dim conn As SqlConnection = obj_con.ObtenerConexion()
         ' Bound 6 gives seven slots, 0 to 6; each parameter name pairs with the value at the same
         ' index.
         Dim array_campos(6) As String
