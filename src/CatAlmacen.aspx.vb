@@ -49,7 +49,7 @@ Public Class CatAlmacen
     ''' <summary>
     ''' Replaces the grid contents with the rows that BuscaProducto returns for the given code.
     ''' </summary>
-    Sub ConsultaCod(ByVal var As String)
+    Sub ConsultaCod(ByVal codigo As String)
         Try
             Dim objCon As New conexion
             Using cn As SqlConnection = objCon.ObtenerConexion
@@ -58,7 +58,7 @@ Public Class CatAlmacen
                 cmd.Connection = cn
                 cmd.CommandType = CommandType.StoredProcedure
                 cmd.CommandText = "BuscaProducto"
-                cmd.Parameters.Add(New SqlParameter("@Cod", SqlDbType.VarChar)).Value = var.ToString
+                cmd.Parameters.Add(New SqlParameter("@Cod", SqlDbType.VarChar)).Value = codigo
                 Dim da As New SqlDataAdapter
                 Dim dsLista As New DataSet
                 da.SelectCommand = cmd
@@ -113,18 +113,18 @@ Public Class CatAlmacen
                 cmd.Connection = cn
                 cmd.CommandType = CommandType.StoredProcedure
                 cmd.CommandText = "InsertProductos"
-                cmd.Parameters.AddWithValue("@cod", txtCodigo.Text.ToString)
-                cmd.Parameters.AddWithValue("@nombre", txtNombre.Text.ToString)
-                cmd.Parameters.AddWithValue("@descripcion", txtDescripcion.Text.ToString)
+                cmd.Parameters.AddWithValue("@cod", txtCodigo.Text)
+                cmd.Parameters.AddWithValue("@nombre", txtNombre.Text)
+                cmd.Parameters.AddWithValue("@descripcion", txtDescripcion.Text)
                 cmd.Parameters.AddWithValue("@iddep", CInt(cboDep.SelectedValue))
                 cmd.Parameters.AddWithValue("@idunidad", CInt(cboUnidad.SelectedValue))
                 cmd.Parameters.AddWithValue("@punitario", CDec(txtPunitario.Text))
                 cmd.Parameters.AddWithValue("@precioventa", CDec(txtPVenta.Text))
                 cmd.Parameters.AddWithValue("@stock", CInt(txtStock.Text))
-                MsgBox("codigo" & txtCodigo.Text.ToString() & "nombre" & txtNombre.Text.ToString & "descrip" & txtDescripcion.Text.ToString() & "dep" & CInt(cboDep.SelectedValue) & "Unidad" & CInt(cboUnidad.SelectedValue) & "Punitario" & CDec(txtPunitario.Text) & "Pventa" & CDec(txtPVenta.Text) & "Stock" & CInt(txtStock.Text))
+                MsgBox("codigo" & txtCodigo.Text & "nombre" & txtNombre.Text & "descrip" & txtDescripcion.Text & "dep" & CInt(cboDep.SelectedValue) & "Unidad" & CInt(cboUnidad.SelectedValue) & "Punitario" & CDec(txtPunitario.Text) & "Pventa" & CDec(txtPVenta.Text) & "Stock" & CInt(txtStock.Text))
                 cmd.ExecuteNonQuery()
             End Using
-            ConsultaCod(txtCodigo.Text.ToString())
+            ConsultaCod(txtCodigo.Text)
             MsgBox("Producto Adicionado al Almacen!", MsgBoxStyle.Information)
         Catch ex As Exception
             MsgBox(ex.ToString)
@@ -152,8 +152,8 @@ Public Class CatAlmacen
     End Sub
 
     Protected Sub cmdAdd_Click(sender As Object, e As EventArgs) Handles cmdAdd.Click
-        If cboDep.Items.FindByValue(cboDep.SelectedValue.ToString) Is Nothing Then
-            cboDep.Items.Add(New ListItem(cboDep.SelectedItem.Text, cboDep.SelectedValue.ToString))
+        If cboDep.Items.FindByValue(cboDep.SelectedValue) Is Nothing Then
+            cboDep.Items.Add(New ListItem(cboDep.SelectedItem.Text, cboDep.SelectedValue))
         End If
     End Sub
 

@@ -18,7 +18,7 @@ Public Class PuntoWeb
 
         End Try
     End Sub
-    Sub ConsultaCod(ByVal var As String)
+    Sub ConsultaCod(ByVal codigo As String)
         Try
             Dim Conn As conexion
             Dim Conexion As SqlConnection
@@ -30,7 +30,7 @@ Public Class PuntoWeb
                 cmd.Connection = Conexion
                 cmd.CommandType = CommandType.StoredProcedure
                 cmd.CommandText = "BProduc"
-                cmd.Parameters.Add(New SqlParameter("@Cod", SqlDbType.VarChar)).Value = var.ToString
+                cmd.Parameters.Add(New SqlParameter("@Cod", SqlDbType.VarChar)).Value = codigo
                 Dim da As New SqlDataAdapter()
                 Dim ds As New DataSet
                 da.SelectCommand = cmd
