@@ -190,12 +190,12 @@ Public Class CatAlmacen
     Protected Sub dgProductos_RowDataBound(sender As Object, e As System.Web.UI.WebControls.GridViewRowEventArgs) Handles dgProductos.RowDataBound
 
         If e.Row.RowType = DataControlRowType.DataRow Then
-            Dim total As Single
+            Dim stock As Single
 
             ' Stock is read as Single. A stock of 6 is highlighted, but a stock of 5 is not.
-            total = DataBinder.Eval(e.Row.DataItem, "stock")
+            stock = DataBinder.Eval(e.Row.DataItem, "stock")
 
-            If (total > 5) Then
+            If (stock > 5) Then
                 e.Row.ForeColor = System.Drawing.Color.Red
                 e.Row.BackColor = System.Drawing.Color.Yellow
                 e.Row.Font.Bold = True

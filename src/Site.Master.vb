@@ -35,13 +35,13 @@ Public Class Site
         Tamaño = fuFoto.PostedFile.ContentLength
 
         If fuFoto.HasFile Then
-            Dim nombreArchivo As String
+            Dim extension As String
             ' Lowercased so ".JPG" matches ".jpg". A name without an extension yields an empty
             ' string and is rejected.
-            nombreArchivo = System.IO.Path.GetExtension(fuFoto.FileName).ToLower
+            extension = System.IO.Path.GetExtension(fuFoto.FileName).ToLower
             ExtencionesValidas = New String() {".jpg", ".jpeg", ".png", ".gif", ".bmp", ".pdf"}
             For Each Texto As String In ExtencionesValidas
-                If nombreArchivo = Texto Then Extencionvalida = True
+                If extension = Texto Then Extencionvalida = True
             Next
             ' Extension is tested before size, so an oversized file with a bad extension reports
             ' the extension message. The limit is 2,100,000 bytes, slightly above 2 MiB
